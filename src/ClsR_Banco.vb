@@ -81,8 +81,8 @@ Public Class ClsR_Banco
 
 			'Obtem o diretorio do banco
 			IntPos = StrPathDb.LastIndexOf("\")
-			' The path must contain a backslash, or LastIndexOf returns -1 and Substring throws.
-			StrPathDir = StrPathDb.Substring(0, IntPos)
+			' A path without a backslash gives an empty directory.
+			StrPathDir = StrPathDb.Substring(0, Math.Max(IntPos, 0))
 
 			'Passo um: selecionar todos os dados
 			StrSql = "select * from " & pStrTableName
