@@ -1,0 +1,92 @@
+''' <summary>
+''' Runs the built program as a user does, in text mode and in the window, on databases made here.
+''' </summary>
+Public Class PrincipalTests
+
+	<Fact>
+	Public Sub TextModeCreatesTheTablesInAnEmptyDatabase()
+		Dim StrDb As String = Path.Combine(NewDir(), "base.mdb")
+		File.WriteAllBytes(StrDb, {})
+		Run(StrDb)
+		Assert.Equal("BDCABO|CABO_KEY|Char(6)" & vbLf & "BDCABO|CABO_BLINDADO|Char(1)" & vbLf & "BDCABO|CABO_KEY_TAG|Char(6)" & vbLf &
+			"BDCFORMA|CABO_KEY|Char(6)" & vbLf & "BDCFORMA|WIRE_KEY|Char(6)" & vbLf & "BDCFORMA|WIRE_QTD|Char(10)" & vbLf & "BDCFORMA|WIRE_DESCR|Char(255)" & vbLf &
+			"BDCMENUS|CMENU_NIVEL|Char(6)" & vbLf & "BDCMENUS|CMENU_KEY|Char(6)" & vbLf & "BDCMENUS|CMENU_DESCR|Char(80)",
+			Sqlite(StrDb, "select m.name, p.name, p.type from sqlite_master m, pragma_table_info(m.name) p order by m.name, p.cid"))
+	End Sub
+
+	<Fact>
+	Public Sub TextModeWithBackupKeepsTheRowsOfOldTables()
+		Dim StrDir As String = NewDir()
+		Dim StrDb As String = Path.Combine(StrDir, "base.mdb")
+		Sqlite(StrDb, "create table BDCABO (CABO_KEY Char(6), CABO_BLINDADO Char(1)); insert into BDCABO values ('A1', 'S'), ('B2', 'N');" &
+			"create table BDCFORMA (CABO_KEY Char(6), WIRE_KEY Char(6), WIRE_QTD Char(10)); insert into BDCFORMA values ('A1', 'W1', '3'), ('B2', 'W2', '4')")
+		Dim ArrOld As Byte() = File.ReadAllBytes(StrDb)
+
+		Run(StrDb & " -b")
+		Assert.Equal("A1|S|-1" & vbLf & "B2|N|-1" & vbLf & "A1|W1|3||text" & vbLf & "B2|W2|4||text" & vbLf & "BDCMENUS",
+			Sqlite(StrDb, "select * from BDCABO; select *, typeof(WIRE_DESCR) from BDCFORMA; select name from sqlite_master where name = 'BDCMENUS'"))
+		Assert.Equal(ArrOld, File.ReadAllBytes(Path.Combine(StrDir, "base.bck")))
+
+		Dim StrSecond As String = Run(StrDb)
+		Assert.DoesNotContain("Atualizando", StrSecond)
+		Assert.DoesNotContain("Criando", StrSecond)
+	End Sub
+
+	<Fact>
+	Public Sub APathThatDoesNotExistOpensTheWindow()
+		Dim ObjProcess As Process = Start(Path.Combine(NewDir(), "nada.mdb"))
+		Try
+			Assert.EndsWith("Caminho Inválido", ObjProcess.StandardOutput.ReadLine)
+			Assert.False(ObjProcess.WaitForExit(2000))
+		Finally
+			ObjProcess.Kill()
+		End Try
+	End Sub
+
+	<Fact>
+	Public Sub AtualizarEndsTheWindowWithOK()
+		Dim ObjForm As New FrmPrincipal
+		' Closing after the click ends the dialog with Cancel if the click did not end it.
+		AddHandler ObjForm.Shown, Sub()
+			CType(ObjForm.Controls("BtAtualizar"), Button).PerformClick()
+			ObjForm.Close()
+		End Sub
+		Assert.Equal(DialogResult.OK, ObjForm.ShowDialog)
+		Assert.Equal("SistemaManutBancoQCPro - Versão: 1.0.0", ObjForm.Text)
+	End Sub
+
+	Shared Function NewDir() As String
+		NewDir = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)
+		Directory.CreateDirectory(NewDir)
+	End Function
+
+	''' <summary>Starts the program with the given arguments, its input closed.</summary>
+	Shared Function Start(ByVal pStrArgs As String) As Process
+		Dim ObjInfo As New ProcessStartInfo("mono", """" & GetType(ClsR_Banco).Assembly.Location & """ " & pStrArgs)
+		ObjInfo.UseShellExecute = False
+		ObjInfo.RedirectStandardInput = True
+		ObjInfo.RedirectStandardOutput = True
+		ObjInfo.StandardOutputEncoding = Text.Encoding.UTF8
+		ObjInfo.EnvironmentVariables("LANG") = "C.UTF-8"
+		Start = Process.Start(ObjInfo)
+		Start.StandardInput.Close()
+	End Function
+
+	''' <summary>Runs the program in text mode and returns what it prints; a message box would wait for a click, so it is ended after a minute.</summary>
+	Shared Function Run(ByVal pStrArgs As String) As String
+		Dim ObjProcess As Process = Start(pStrArgs)
+		If Not ObjProcess.WaitForExit(60000) Then ObjProcess.Kill()
+		Return ObjProcess.StandardOutput.ReadToEnd
+	End Function
+
+	''' <summary>Runs the sqlite3 command on the file and returns what it prints.</summary>
+	Shared Function Sqlite(ByVal pStrDb As String, ByVal pStrSql As String) As String
+		Dim ObjInfo As New ProcessStartInfo("sqlite3", """" & pStrDb & """ """ & pStrSql & """")
+		ObjInfo.UseShellExecute = False
+		ObjInfo.RedirectStandardOutput = True
+		Using ObjProcess As Process = Process.Start(ObjInfo)
+			Return ObjProcess.StandardOutput.ReadToEnd.Trim
+		End Using
+	End Function
+
+End Class
