@@ -2,8 +2,7 @@ Public Class ClsR_FileXmlTests
 
 	<Fact>
 	Public Sub ReadsSavesAndErasesTheDataSet()
-		Dim StrDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-		Directory.CreateDirectory(StrDir)
+		Dim StrDir As String = PrincipalTests.NewDir
 		Dim StrIn As String = Path.Combine(StrDir, "in.xml"), StrOut As String = Path.Combine(StrDir, "out.xml")
 		Dim ObjDs As New DataSet("Dados")
 		ObjDs.Tables.Add("CABO").Columns.Add("CABO_KEY")
