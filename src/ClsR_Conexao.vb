@@ -91,9 +91,12 @@ Public Class ClsR_Conexao
 			MyObjType = ObjDw.Item(11)
 			If MyObjType = 130 Then
 				StrTypes = ClsR_Field.Types.Text
+			Else
+				StrTypes = ClsR_Field.Types.Number
 			End If
-			' Column 3 is COLUMN_NAME and column 13 is CHARACTER_MAXIMUM_LENGTH.
-			ObjClsR_Field = New ClsR_Field(ObjDw.Item(3), ObjDw.Item(13), StrTypes)
+			' Column 3 is COLUMN_NAME and column 13 is CHARACTER_MAXIMUM_LENGTH, which is null for
+			' numbers and dates: those get 255, the widest Char, so their values fit as text.
+			ObjClsR_Field = New ClsR_Field(ObjDw.Item(3), IIf(IsDBNull(ObjDw.Item(13)), 255, ObjDw.Item(13)), StrTypes)
 			LstFields.Add(ObjClsR_Field)
 		Next
 

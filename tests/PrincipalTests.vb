@@ -18,12 +18,12 @@ Public Class PrincipalTests
 	Public Sub TextModeWithBackupKeepsTheRowsOfOldTables()
 		Dim StrDir As String = NewDir()
 		Dim StrDb As String = Path.Combine(StrDir, "base.mdb")
-		Sqlite(StrDb, "create table BDCABO (CABO_KEY Char(6), CABO_BLINDADO Char(1)); insert into BDCABO values ('A1', 'S'), ('B2', 'N');" &
+		Sqlite(StrDb, "create table BDCABO (CABO_KEY Char(6), CABO_BLINDADO Char(1), CABO_QTD Integer); insert into BDCABO values ('A1', 'S', 3), ('B2', 'N', 4);" &
 			"create table BDCFORMA (CABO_KEY Char(6), WIRE_KEY Char(6), WIRE_QTD Char(10)); insert into BDCFORMA values ('A1', 'W1', '3'), ('B2', 'W2', '4')")
 		Dim ArrOld As Byte() = File.ReadAllBytes(StrDb)
 
 		Run(StrDb & " -b")
-		Assert.Equal("A1|S|-1" & vbLf & "B2|N|-1" & vbLf & "A1|W1|3||text" & vbLf & "B2|W2|4||text" & vbLf & "BDCMENUS",
+		Assert.Equal("A1|S|3|-1" & vbLf & "B2|N|4|-1" & vbLf & "A1|W1|3||text" & vbLf & "B2|W2|4||text" & vbLf & "BDCMENUS",
 			Sqlite(StrDb, "select * from BDCABO; select *, typeof(WIRE_DESCR) from BDCFORMA; select name from sqlite_master where name = 'BDCMENUS'"))
 		Assert.Equal(ArrOld, File.ReadAllBytes(Path.Combine(StrDir, "base.bck")))
 
