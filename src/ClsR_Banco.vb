@@ -31,6 +31,7 @@ Public Class ClsR_Banco
 		For Each ObjField In pLstFields
 			Select Case ObjField.Type
 				Case ClsR_Field.Types.Number
+					StrStringSql = "Numeric"
 				Case ClsR_Field.Types.Text
 					StrStringSql = "Char"
 			End Select
