@@ -74,7 +74,8 @@ Module Principal
             Console.WriteLine(StrMsgErro)
 
             'Se a caixa de diálogo terminou com sucesso, pega o caminho do banco
-            If clsLocAtuDB.ShowDialog = Windows.Forms.DialogResult.OK Then
+            ' A blank path, or one that names no file, changes nothing, neither backup nor update.
+            If clsLocAtuDB.ShowDialog = Windows.Forms.DialogResult.OK AndAlso IO.File.Exists(clsLocAtuDB.TxtCaminhoBanco.Text) Then
                 StrDBPath = clsLocAtuDB.TxtCaminhoBanco.Text
                 ' The backup is taken before UpdateDB, so the copy holds the database as it was
                 ' before any change.
@@ -97,8 +98,7 @@ Module Principal
     ''' <param name="pStrPathDB">Caminho completo do banco</param>
     ''' <remarks></remarks>
     Public Sub UpdateDB(ByVal pStrPathDB As String)
-        ' A blank path skips every change, for example when the window is confirmed with an empty
-        ' box.
+        ' A blank path skips every change.
         If pStrPathDB.Trim <> "" Then
             Dim clsACC As New ClsR_Banco(pStrPathDB)
 

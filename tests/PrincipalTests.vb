@@ -34,13 +34,19 @@ Public Class PrincipalTests
 
 	<Fact>
 	Public Sub APathThatDoesNotExistOpensTheWindow()
-		Dim ObjProcess As Process = Start(Path.Combine(NewDir(), "nada.mdb"))
+		Dim StrDb As String = Path.Combine(NewDir(), "nada.mdb")
+		Dim ObjProcess As Process = Start(StrDb)
 		Try
 			Assert.EndsWith("Caminho Inválido", ObjProcess.StandardOutput.ReadLine)
 			Assert.False(ObjProcess.WaitForExit(2000))
 		Finally
 			ObjProcess.Kill()
 		End Try
+
+		' Confirmed with the box still empty and the backup asked for, the window changes nothing.
+		Console.SetIn(New StringReader(""))
+		Answer(Sub() Principal.Main({StrDb, "-b"}))
+		Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(StrDb)))
 	End Sub
 
 	<Fact>
@@ -53,6 +59,25 @@ Public Class PrincipalTests
 		End Sub
 		Assert.Equal(DialogResult.OK, ObjForm.ShowDialog)
 		Assert.Equal("SistemaManutBancoQCPro - Versão: 1.0.0", ObjForm.Text)
+	End Sub
+
+	''' <summary>Runs the action, clicking Atualizar in the main window and closing each message box.</summary>
+	Shared Sub Answer(ByVal pAction As Action)
+		Dim ObjIdle As EventHandler = Sub()
+			For Each ObjForm As Form In Application.OpenForms.Cast(Of Form).ToArray
+				If TypeOf ObjForm Is FrmPrincipal Then
+					CType(ObjForm, FrmPrincipal).BtAtualizar.PerformClick()
+				ElseIf ObjForm.Visible Then
+					ObjForm.Close()
+				End If
+			Next
+		End Sub
+		AddHandler Application.Idle, ObjIdle
+		Try
+			pAction()
+		Finally
+			RemoveHandler Application.Idle, ObjIdle
+		End Try
 	End Sub
 
 	Shared Function NewDir() As String
