@@ -88,7 +88,7 @@ Public Class ClsR_Banco
 			'Passo um: selecionar todos os dados
 			StrSql = "select * from " & pStrTableName
 			ObjOleDa = New OleDbDataAdapter(StrSql, ObjCn.ObjCon)
-			' From the drop onward, this in-memory copy is the only copy of the rows.
+			' The rows are reinserted from this in-memory copy after the drop.
 			ObjOleDa.Fill(ObjDsTemp, pStrTableName)
 
 			'cria nova collection
@@ -119,6 +119,9 @@ Public Class ClsR_Banco
 				LstFields.Add(ObjFieldTemp)
 			Next
 
+			' The drop, the create and the inserts run in one transaction. A failed statement rolls
+			' it back and ends the rebuild, so the table stays as it was, with all its rows.
+			ObjCn.ObjTrans = ObjCn.ObjCon.BeginTransaction
 			'Deleta a tabela
 			DeleteTable(pStrTableName)
 
@@ -130,6 +133,7 @@ Public Class ClsR_Banco
 			' New fields come after the old ones. InsertData relies on this order for its
 			' positional values.
 			CreateTable(pStrTableName, LstFields)
+			If ObjCn.ObjTrans Is Nothing Then Exit Sub
 
 			'cria as colunas novas
 
@@ -157,10 +161,11 @@ Public Class ClsR_Banco
 					ObjFieldValue.Value = ObjDwTemp.Item(ObjField.Name)
 					LstValueField.Add(ObjFieldValue)
 				Next
-				' Execute shows an OleDbException in a message box and returns, so a failed row
-				' does not stop the loop.
 				InsertData(pStrTableName, LstValueField)
+				If ObjCn.ObjTrans Is Nothing Then Exit Sub
 			Next
+			ObjCn.ObjTrans.Commit()
+			ObjCn.ObjTrans = Nothing
 		End If
 	End Sub
 

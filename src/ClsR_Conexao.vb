@@ -7,6 +7,8 @@ Public Class ClsR_Conexao
 
 	Private FlgCon As Integer
 	Public ObjCon As OleDbConnection
+	' The pending transaction, if any. A failed statement rolls it back and clears it.
+	Public ObjTrans As OleDbTransaction
 
 	Sub New()
 	End Sub
@@ -32,11 +34,16 @@ Public Class ClsR_Conexao
 		Try
 			ObjCmd.Connection = ObjCon
 			ObjCmd.CommandText = pStrSql
-			' Returns the number of rows affected. After an OleDbException it shows the message
-			' and returns Nothing.
+			ObjCmd.Transaction = ObjTrans
+			' Returns the number of rows affected. After an OleDbException it shows the message,
+			' rolls back the pending transaction and returns Nothing.
 			Execute = ObjCmd.ExecuteNonQuery
 		Catch ObjOleDbException As OleDbException
 			MsgBox(ObjOleDbException.Message)
+			If Not ObjTrans Is Nothing Then
+				ObjTrans.Rollback()
+				ObjTrans = Nothing
+			End If
 		End Try
 	End Function
 
@@ -46,6 +53,7 @@ Public Class ClsR_Conexao
 		Try
 			ObjCmd.Connection = ObjCon
 			ObjCmd.CommandText = pStrSql
+			ObjCmd.Transaction = ObjTrans
 			For Each ObjValue In pLstValues
 				' OLE DB parameters are positional. The "?" name is not matched, so the order of
 				' the values must follow the placeholders.
@@ -54,6 +62,10 @@ Public Class ClsR_Conexao
 			Execute = ObjCmd.ExecuteNonQuery
 		Catch ObjOleDbException As OleDbException
 			MsgBox(ObjOleDbException.Message)
+			If Not ObjTrans Is Nothing Then
+				ObjTrans.Rollback()
+				ObjTrans = Nothing
+			End If
 		End Try
 	End Function
 

@@ -29,6 +29,10 @@ Namespace Global.System.Data.OleDb
 			ObjSqlite.Close()
 		End Sub
 
+		Function BeginTransaction() As OleDbTransaction
+			Return New OleDbTransaction With {.ObjSqlite = ObjSqlite.BeginTransaction}
+		End Function
+
 		''' <summary>
 		''' The Tables rowset lists the database's own tables; the Columns rowset lists the columns
 		''' of the table named by restriction 2. Columns come in OLE DB's order, read by position.
@@ -73,6 +77,18 @@ Namespace Global.System.Data.OleDb
 		Public Shared ReadOnly Columns As Guid = Guid.NewGuid
 	End Class
 
+	Public Class OleDbTransaction
+		Friend ObjSqlite As Global.Mono.Data.Sqlite.SqliteTransaction
+
+		Sub Commit()
+			ObjSqlite.Commit()
+		End Sub
+
+		Sub Rollback()
+			ObjSqlite.Rollback()
+		End Sub
+	End Class
+
 	Public Class OleDbParameter
 		Public Value As Object
 
@@ -85,10 +101,12 @@ Namespace Global.System.Data.OleDb
 	Public Class OleDbCommand
 		Public Connection As OleDbConnection
 		Public CommandText As String
+		Public Transaction As OleDbTransaction
 		Public Parameters As New Collections.Generic.List(Of OleDbParameter)
 
 		Function ExecuteNonQuery() As Integer
 			Dim ObjCmd As New Global.Mono.Data.Sqlite.SqliteCommand(CommandText, Connection.ObjSqlite)
+			If Transaction IsNot Nothing Then ObjCmd.Transaction = Transaction.ObjSqlite
 			For Each ObjParameter As OleDbParameter In Parameters
 				ObjCmd.Parameters.Add(New Global.Mono.Data.Sqlite.SqliteParameter With {.Value = ObjParameter.Value})
 			Next

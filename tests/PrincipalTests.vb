@@ -33,6 +33,15 @@ Public Class PrincipalTests
 	End Sub
 
 	<Fact>
+	Public Sub AFailedRebuildLeavesTheTableWithItsRows()
+		Dim StrDb As String = Path.Combine(NewDir(), "base.mdb")
+		' The create fails on the column name, after the drop.
+		Sqlite(StrDb, "create table BDCABO (CABO_KEY Char(6), [CABO-COR] Char(6)); insert into BDCABO values ('A1', 'AZUL'), ('B2', 'VERDE')")
+		Answer(Sub() UpdateDB(StrDb))
+		Assert.Equal("A1|AZUL" & vbLf & "B2|VERDE", Sqlite(StrDb, "select * from BDCABO"))
+	End Sub
+
+	<Fact>
 	Public Sub APathThatDoesNotExistOpensTheWindow()
 		Dim StrDb As String = Path.Combine(NewDir(), "nada.mdb")
 		Dim ObjProcess As Process = Start(StrDb)
