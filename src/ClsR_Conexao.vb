@@ -94,21 +94,21 @@ Public Class ClsR_Conexao
 		Dim ObjDt As DataTable
 		Dim ObjDw As DataRow
 		Dim ObjClsR_Field As ClsR_Field
-		Dim StrTypes As ClsR_Field.Types
-		Dim MyObjType As Object
+		Dim IntType As ClsR_Field.Types
+		Dim ObjDataType As Object
 		ObjDt = ObjCon.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, pStrTableName, Nothing})
 
 		For Each ObjDw In ObjDt.Rows
-			' Column 11 is DATA_TYPE. 130 is DBTYPE_WSTR.
-			MyObjType = ObjDw.Item(11)
-			If MyObjType = 130 Then
-				StrTypes = ClsR_Field.Types.Text
+			' Column 11 is DATA_TYPE.
+			ObjDataType = ObjDw.Item(11)
+			If ObjDataType = OleDbType.WChar Then
+				IntType = ClsR_Field.Types.Text
 			Else
-				StrTypes = ClsR_Field.Types.Number
+				IntType = ClsR_Field.Types.Number
 			End If
 			' Column 3 is COLUMN_NAME and column 13 is CHARACTER_MAXIMUM_LENGTH, which is null for
 			' numbers and dates: those get 255, the widest Char, so their values fit as text.
-			ObjClsR_Field = New ClsR_Field(ObjDw.Item(3), IIf(IsDBNull(ObjDw.Item(13)), 255, ObjDw.Item(13)), StrTypes)
+			ObjClsR_Field = New ClsR_Field(ObjDw.Item(3), IIf(IsDBNull(ObjDw.Item(13)), 255, ObjDw.Item(13)), IntType)
 			LstFields.Add(ObjClsR_Field)
 		Next
 

@@ -61,9 +61,9 @@ Namespace Global.System.Data.OleDb
 						Dim ObjSize As Object = DBNull.Value
 						Dim ObjMatch = Text.RegularExpressions.Regex.Match(StrType, "\((\d+)\)")
 						If ObjMatch.Success Then ObjSize = CInt(ObjMatch.Groups(1).Value)
-						' DATA_TYPE follows SQLite's type affinity: 130 (DBTYPE_WSTR) for text, 3
-						' (DBTYPE_I4) for integers, 5 (DBTYPE_R8) for the rest.
-						Dim IntType As Integer = If(StrType Like "*CHAR*" OrElse StrType Like "*TEXT*" OrElse StrType Like "*CLOB*", 130, If(StrType Like "*INT*", 3, 5))
+						' DATA_TYPE follows SQLite's type affinity: WChar for text, Integer for integers,
+						' Double for the rest.
+						Dim IntType As Integer = If(StrType Like "*CHAR*" OrElse StrType Like "*TEXT*" OrElse StrType Like "*CLOB*", OleDbType.WChar, If(StrType Like "*INT*", OleDbType.Integer, OleDbType.Double))
 						ObjDt.Rows.Add(Nothing, Nothing, pRestrictions(2), ObjReader.GetString(1), Nothing, Nothing, ObjReader.GetInt64(0), False, Nothing, Nothing, True, IntType, Nothing, ObjSize)
 					End While
 				End Using
