@@ -12,9 +12,9 @@ Public Class ClsR_Field
 	Public Type As ClsR_Field.Types
 	Public Value As Object
 
-	Sub New(ByVal pStrName As String, ByVal pStrSize As Integer, ByVal pIntType As ClsR_Field.Types)
+	Sub New(ByVal pStrName As String, ByVal pIntSize As Integer, ByVal pIntType As ClsR_Field.Types)
 		Name = pStrName
-		Size = pStrSize
+		Size = pIntSize
 		Type = pIntType
 	End Sub
 End Class
