@@ -24,21 +24,21 @@ Public Class ClsR_Banco
 	Function CreateTable(ByVal pStrTable As String, ByVal pLstFields As Collection)
 		Dim ObjField As ClsR_Field
 		Dim StrSql As String
-		Dim StrFields As String = ""
-		Dim StrStringSql As String
+		Dim StrSeparator As String = ""
+		Dim StrSqlType As String
 
 		'laco for eacho para ler os parametros passados na collection
 		For Each ObjField In pLstFields
 			Select Case ObjField.Type
 				Case ClsR_Field.Types.Number
-					StrStringSql = "Numeric"
+					StrSqlType = "Numeric"
 				Case ClsR_Field.Types.Text
-					StrStringSql = "Char"
+					StrSqlType = "Char"
 			End Select
 			' Fields are joined with commas, and the first gets an empty separator, so a Text
 			' field named COD with size 10 gives "COD Char(10)".
-			StrSql = StrSql & StrFields & ObjField.Name & " " & StrStringSql & "(" & ObjField.Size.ToString & ")"
-			StrFields = ","
+			StrSql = StrSql & StrSeparator & ObjField.Name & " " & StrSqlType & "(" & ObjField.Size.ToString & ")"
+			StrSeparator = ","
 		Next
 
 		ObjCn.Execute("create table " & pStrTable & " ( " & StrSql & " )")
@@ -185,13 +185,13 @@ Public Class ClsR_Banco
 	Sub InsertData(ByVal pStrTableName As String, ByVal pLstFieldsValue As Collection)
 		Dim ObjField As ClsR_Field
 		Dim StrSql As String
-		Dim StrFields As String = ""
+		Dim StrSeparator As String = ""
 		Dim LstValues As New Collection
 		For Each ObjField In pLstFieldsValue
-			StrSql = StrSql & StrFields & "?"
+			StrSql = StrSql & StrSeparator & "?"
 			' Every value is bound as a string.
 			LstValues.Add("" & ObjField.Value)
-			StrFields = ","
+			StrSeparator = ","
 		Next
 		ObjCn.Execute("insert into " & pStrTableName & " values (" & StrSql & ")", LstValues)
 	End Sub
