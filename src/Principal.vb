@@ -1,5 +1,3 @@
-Imports Sistema_Manut_Banco_QCPro.Conversores
-
 Module Principal
     'Variável global com o mode de execução, texto ou visual
     Public IntRunMode As ShowMode
