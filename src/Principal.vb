@@ -100,67 +100,67 @@ Module Principal
         If pStrPathDB.Trim <> "" Then
             Dim clsACC As New ClsR_Banco(pStrPathDB)
 
-            Dim corTabelas As Collection
+            Dim LstFields As Collection
             Dim fieldA As ClsR_Field
 
             'Tabela BDCABO, recebeu novo campo, o CABO_KEY_TAG
-            corTabelas = New Collection
+            LstFields = New Collection
             ' An existing table only gains the missing column, and the other columns are left
             ' untouched.
             If clsACC.ThereIsTable("BDCABO") Then
                 If Not clsACC.ThereIsField("BDCABO", "CABO_KEY_TAG") Then
                     fieldA = New ClsR_Field("CABO_KEY_TAG", 6, ClsR_Field.Types.Text)
                     fieldA.Value = "-1"
-                    corTabelas.Add(fieldA)
+                    LstFields.Add(fieldA)
                     Console.WriteLine("Atualizando a tabela BDCABO...")
-                    clsACC.UpdateTable("BDCABO", corTabelas)
+                    clsACC.UpdateTable("BDCABO", LstFields)
                 End If
             Else
                 fieldA = New ClsR_Field("CABO_KEY", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("CABO_BLINDADO", 1, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("CABO_KEY_TAG", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 Console.WriteLine("Criando a tabela BDCABO...")
-                clsACC.CreateTable("BDCABO", corTabelas)
+                clsACC.CreateTable("BDCABO", LstFields)
             End If
 
             'Tabela BDCFORMA recebeu 1 novo campo
-            corTabelas = New Collection
+            LstFields = New Collection
             If clsACC.ThereIsTable("BDCFORMA") Then
                 If Not clsACC.ThereIsField("BDCFORMA", "WIRE_DESCR") Then
                     fieldA = New ClsR_Field("WIRE_DESCR", 255, ClsR_Field.Types.Text)
                     fieldA.Value = ""
-                    corTabelas.Add(fieldA)
+                    LstFields.Add(fieldA)
                     Console.WriteLine("Atualizando a tabela BDCFORMA...")
-                    clsACC.UpdateTable("BDCFORMA", corTabelas)
+                    clsACC.UpdateTable("BDCFORMA", LstFields)
                 End If
             Else
                 fieldA = New ClsR_Field("CABO_KEY", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("WIRE_KEY", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("WIRE_QTD", 10, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("WIRE_DESCR", 255, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 Console.WriteLine("Criando a tabela BDCFORMA...")
-                clsACC.CreateTable("BDCFORMA", corTabelas)
+                clsACC.CreateTable("BDCFORMA", LstFields)
             End If
 
             'Tabela BDCMENUS não estava sendo criada automaticamente
-            corTabelas = New Collection
+            LstFields = New Collection
             ' BDCMENUS is only created when absent. An existing one is never altered.
             If Not clsACC.ThereIsTable("BDCMENUS") Then
                 fieldA = New ClsR_Field("CMENU_NIVEL", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("CMENU_KEY", 6, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 fieldA = New ClsR_Field("CMENU_DESCR", 80, ClsR_Field.Types.Text)
-                corTabelas.Add(fieldA)
+                LstFields.Add(fieldA)
                 Console.WriteLine("Criando a tabela BDCMENUS...")
-                clsACC.CreateTable("BDCMENUS", corTabelas)
+                clsACC.CreateTable("BDCMENUS", LstFields)
             End If
 
             Console.WriteLine("Atualização terminada!")
